@@ -42,7 +42,7 @@ Public Class AfficheScore
     Dim Li As ListViewItem
     Dim n As ScoreNiveau
     ' Scores.txt is looked for in the folder of the calling assembly.
-    Dim path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetCallingAssembly.GetName.CodeBase)
+    Dim path As String = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetCallingAssembly.GetName.CodeBase).LocalPath)
     Try
       ' A missing or unreadable file is ignored, and the table read last is shown unchanged.
       Dim sr As New StreamReader(System.IO.Path.Combine(path, "Scores.txt"))

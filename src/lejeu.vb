@@ -213,7 +213,7 @@ Public Class lejeu
 
 
         Dim mPath As String
-        mPath = Path.GetDirectoryName(Assembly.GetCallingAssembly().GetName().CodeBase)
+        mPath = Path.GetDirectoryName(New Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath)
 
         Dim sw As StreamWriter
         Try
@@ -265,7 +265,7 @@ Public Class lejeu
         Dim i As Integer
         Dim x As ScoreNiveau
 
-        mPath = Path.GetDirectoryName(Assembly.GetCallingAssembly().GetName().CodeBase)
+        mPath = Path.GetDirectoryName(New Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath)
         ' Any I/O error is swallowed here, and the file is then left as it was or partly written.
         Try
 
@@ -305,7 +305,7 @@ Public Class lejeu
 
         Dim fileReader As StreamReader
         Dim mPath As String
-        mPath = Path.GetDirectoryName(Assembly.GetCallingAssembly().GetName().CodeBase)
+        mPath = Path.GetDirectoryName(New Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath)
         ' The sound paths are set before the Try, so they exist even when the level file cannot be
         ' read.
         Soncloche = Path.Combine(mPath, "cloche.wav")
@@ -365,7 +365,7 @@ Public Class lejeu
         Dim mPath As String
         Dim s1 As String
 
-        mPath = Path.GetDirectoryName(Assembly.GetCallingAssembly().GetName().CodeBase)
+        mPath = Path.GetDirectoryName(New Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath)
         TableauScore = New Scores()
 
         Try
@@ -728,7 +728,7 @@ Public Class lejeu
         Dim Soncloche As String
         Dim mPath As String
 
-        mPath = Path.GetDirectoryName(Assembly.GetCallingAssembly().GetName().CodeBase)
+        mPath = Path.GetDirectoryName(New Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath)
         Soncloche = Path.Combine(mPath, "fin.wav")
 
         Son.Play(Soncloche)
@@ -852,7 +852,7 @@ Public Class lejeu
         NomDuJoueurSaisie.Text = ""
         NomDuJoueurSaisie.BorderStyle = System.Windows.Forms.BorderStyle.None
         NomDuJoueurSaisie.ForeColor = Color.White
-        NomDuJoueurSaisie.BackColor = Color.FromArgb(&H414141)
+        NomDuJoueurSaisie.BackColor = Color.FromArgb(&HFF414141)
         FenetreJeu1.Controls.Add(NomDuJoueurSaisie)
 
         wcImage = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.ok.png"))
