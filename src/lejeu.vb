@@ -30,7 +30,7 @@ Public Class lejeu
     Protected pion As New Sprite_Sid
     Protected Bitmap_2CV As Bitmap
 
-    Public Sprite_tableau As New Sprite_Sid
+    Public Sprite_tableau As New Sprite_Sid With {.IsActive = False}
 
     'A new SpriteText for the event time.
     Protected Sprite_AfficheNiveau As New SpriteText
@@ -891,7 +891,7 @@ Public Class lejeu
     End Sub
 
     Private Sub sauve()
-
+        EnregistreFichierScore()
     End Sub
 
     Private Sub gagner()
@@ -1162,18 +1162,19 @@ Public Class lejeu
 
             Sprite_Fin.selection = True
 
-            ' If the Sprite_tableau overlay is still up, the name is taken from the label and the
-            ' overlay is removed. flag then tells the "non" answer to move on to the next level,
-            ' since the score board click that normally does that was bypassed.
+            ' If a Sprite_tableau overlay is still up, it is removed. For the score board (not the
+            ' rules or about overlay) the name is taken from its label, and flag then tells the
+            ' "non" answer to move on to the next level, since the score board click that
+            ' normally does that was bypassed.
             If Sprite_tableau.IsActive Then
 
-                JoueurEnCours = NomDuJoueur.Text
+                If Not ModeRegles Then JoueurEnCours = NomDuJoueur.Text
                 FenetreJeu1.Controls.Remove(NomDuJoueur)
 
                 ' alors qu'il etait en train de faire une partie
                 Sprite_tableau.Desactive()
                 FenetreJeu1.FenetreJeu_Sprites.Remove(Sprite_tableau)
-                flag = True
+                flag = Not ModeRegles
 
             End If
 

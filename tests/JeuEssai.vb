@@ -8,6 +8,10 @@ Public MustInherit Class JeuEssai
 
   Public Shared ReadOnly Dossier As String = AppDomain.CurrentDomain.BaseDirectory
 
+  ' Bob saved during level 1, so the game offers level 2.
+  Protected Const Sauvegarde As String = "Fichier Scores!" & vbLf & "Dernier Niveau ;Bob;1;120!" & vbLf &
+    "Niveau 1;Bob;2;180000!Niveau 2;Valdalia;3;0!Niveau 3;Valdalia;4;0!Fin du fichier"
+
   ' Starts the game with the given Scores.txt, or with none for a first launch.
   Protected Sub Lance(Optional ByVal scores As String = Nothing)
     If scores Is Nothing Then File.Delete(Fichier("Scores.txt")) Else File.WriteAllText(Fichier("Scores.txt"), scores)
@@ -25,6 +29,10 @@ Public MustInherit Class JeuEssai
 
   Protected Shared Function Fichier(ByVal nom As String) As String
     Return Path.Combine(Dossier, nom)
+  End Function
+
+  Protected Shared Function Pos(ByVal s As Sprite_Sid) As Point
+    Return New Point(s.X, s.Y)
   End Function
 
   Protected Function Piece(ByVal i As Integer) As Sprite_Sid

@@ -6,13 +6,6 @@ Imports Microsoft.WindowsCE.Forms
 Public Class PartieTests
   Inherits JeuEssai
 
-  Private Const Sauvegarde As String = "Fichier Scores!" & vbLf & "Dernier Niveau ;Bob;1;120!" & vbLf &
-    "Niveau 1;Bob;2;180000!Niveau 2;Valdalia;3;0!Niveau 3;Valdalia;4;0!Fin du fichier"
-
-  Private Shared Function Pos(ByVal s As Sprite_Sid) As Point
-    Return New Point(s.X, s.Y)
-  End Function
-
   <Fact>
   Public Sub DemarrageOuvreLAireDeJeu()
     Lance()
