@@ -684,7 +684,7 @@ Public Class lejeu
     ''' <summary>
     ''' This snaps a coordinate onto an 80 pixel grid line when it is within about 10 pixels of one,
     ''' and otherwise returns it unchanged, so a dragged piece moves freely between lines. For
-    ''' example 163 gives 160, 200 stays 200, and anything below 80, including negative values,
+    ''' example 163 gives 160, 200 stays 200, and anything below 10, including negative values,
     ''' gives 0.
     ''' </summary>
     Public Function XYcase(ByVal X As Integer) As Integer
@@ -692,7 +692,7 @@ Public Class lejeu
 
         x1 = X
 
-        If X < delta Then
+        If X < Appro Then
             x1 = X_case
         ElseIf X > Ynom And X < 90 Then
             x1 = delta
@@ -943,7 +943,7 @@ Public Class lejeu
         Dim xx As Integer
 
         ' Either fewer moves or a lower stored remaining time is enough to show the record banner.
-        If ScoreN.Mvt > Total_Mvt Or ScoreN.Temps > temps Then
+        If ScoreN.Mvt > Total_Mvt Or ScoreN.Temps < temps Then
             ' The cup goes beside the current move count, drawn at 860, for a record, or beside
             ' the stored count, drawn at 720, otherwise.
             xx = 805
