@@ -34,7 +34,7 @@ Partial Class AfficheScore
     Me.ListScore.Name = "ListScore"
     Me.ListScore.Size = New System.Drawing.Size(233, 255)
     Me.ListScore.TabIndex = 0
-    Me.ListScore.Visible = False
+    Me.ListScore.View = System.Windows.Forms.View.Details
     '
     'Joueur
     '

@@ -153,7 +153,11 @@ Public Class lejeu
     Public JoueurEnCours As String = "...."
 
 
-    Public Shared Sub Main()
+    Public Shared Sub Main(ByVal args() As String)
+        If args.Length > 0 AndAlso args(0) = "scores" Then
+            Application.Run(New AfficheScore())
+            Return
+        End If
         Application.Run(lejeu)
     End Sub
 
