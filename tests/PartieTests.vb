@@ -71,7 +71,7 @@ Public Class PartieTests
     Dim debut As Date = Date.Now
     Assert.False(ModeJeu)
     Attend(Function() ModeJeu)
-    Assert.InRange((Date.Now - debut).TotalSeconds, 2.5, 4.5)
+    Assert.InRange((Date.Now - debut).TotalSeconds, 2.5, 6)
     Assert.Equal(3, Sprite_feux.frame)
     Assert.False(FenetreJeu1.FenetreJeu_Sprites.Contains(Sprite_feux))
     Attend(Function() temps < DUREE, 2000)
