@@ -19,10 +19,10 @@ Public MustInherit Class JeuEssai
     Application.DoEvents()
   End Sub
 
-  ' A first launch with the given name, up to the end of the light.
-  Protected Sub LanceNiveau1(Optional ByVal nom As String = "Ana")
+  ' A first launch as Ana, up to the end of the light.
+  Protected Sub LanceNiveau1()
     Lance()
-    NomDuJoueurSaisie.Text = nom
+    NomDuJoueurSaisie.Text = "Ana"
     Clic(330, 110)
     Attend(Function() ModeJeu)
   End Sub
