@@ -186,8 +186,7 @@ Public Class lejeu
         s_nom_joueur = Deco(1)
         Deco2 = s_nom_joueur.Split(";"c)
         JoueurEnCours = Deco2(1)
-        ' The file stores the level in progress when it was written, so play resumes at the one
-        ' after it.
+        ' The file stores the last level won, so play resumes at the one after it.
         NiveauxEnCours = Integer.Parse(Deco2(2)) + 1
         Score = Integer.Parse(Deco2(3))
 
@@ -895,6 +894,9 @@ Public Class lejeu
     End Sub
 
     Private Sub sauve()
+        ' The file keeps the last level won: the one on the score board when it is up (flag),
+        ' else the one before the level in progress.
+        If Not flag Then NiveauxEnCours = Math.Max(NiveauxEnCours - 1, 0)
         EnregistreFichierScore()
     End Sub
 

@@ -20,7 +20,25 @@ Public Class QuitterTests
     Clic(150, 260)
     Assert.True(IsDisposed)
     Assert.Equal(ScreenOrientation.Angle0, SystemSettings.ScreenOrientation)
-    Assert.Contains("Dernier Niveau ;Ana;1;0!", File.ReadAllText(Fichier("Scores.txt")))
+    Assert.Contains("Dernier Niveau ;Ana;0;0!", File.ReadAllText(Fichier("Scores.txt")))
+  End Sub
+
+  <Fact>
+  Public Sub OuiGardeLeDernierNiveauGagne()
+    ' On the resume screen, the saved level stays as it was.
+    Lance(Sauvegarde)
+    Stop_()
+    Clic(150, 260)
+    Assert.Contains("Dernier Niveau ;Bob;1;120!", File.ReadAllText(Fichier("Scores.txt")))
+    ' With the score board up, the level on it was just won.
+    Using jeu As New QuitterTests()
+      jeu.LanceNiveau1()
+      jeu.Glisse(280, 120, 280, 280)
+      jeu.Glisse(80, 200, 660, 200)
+      jeu.Stop_()
+      jeu.Clic(150, 260)
+    End Using
+    Assert.Contains("Dernier Niveau ;Ana;1;", File.ReadAllText(Fichier("Scores.txt")))
   End Sub
 
   <Fact>
