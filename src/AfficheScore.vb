@@ -47,8 +47,8 @@ Public Class AfficheScore
       ' A missing or unreadable file is ignored, and the table read last is shown unchanged.
       Dim sr As New StreamReader(System.IO.Path.Combine(path, "Scores.txt"))
       Dim s1 = sr.ReadToEnd
-      DecodeScore(s1)
       sr.Close()
+      DecodeScore(s1)
     Catch ex As Exception
 
     End Try

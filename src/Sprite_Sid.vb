@@ -131,7 +131,7 @@ Public Class Sprite_Sid
         If selection = False Then
             g.DrawImage(Sprite_Bitmap, New Rectangle(sx, sy, width, height), 0, 0, width, height, GraphicsUnit.Pixel, Transparency)
         Else
-            g.DrawImage(Sprite_Bitmap, New Rectangle(sx, sy, width, height), width + 1, 0, width, height, GraphicsUnit.Pixel, Transparency)
+            g.DrawImage(Sprite_Bitmap, New Rectangle(sx, sy, width, height), width, 0, width, height, GraphicsUnit.Pixel, Transparency)
         End If
     End Sub
     Public Sub EffaceSprite(ByVal g As System.Drawing.Graphics, ByVal bmBack As Bitmap)

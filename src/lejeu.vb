@@ -201,7 +201,7 @@ Public Class lejeu
             Deco2 = s1.Split(";"c)
             ' maintenant on a un tableau de ligne
             ' fichier des scores
-            x = New ScoreNiveau(i, Deco2(1), Integer.Parse(Deco2(2)), 30000, Deco2(3))
+            x = New ScoreNiveau(i - 1, Deco2(1), Integer.Parse(Deco2(2)), Long.Parse(Deco2(3)), 0)
             TableauScore.AjouteScore(x)
         Next
 
@@ -277,7 +277,7 @@ Public Class lejeu
             sw.WriteLine("Fichier Scores Valdalia (c) D PELNOLIN 2010!")
 
             i = NiveauxEnCours
-            ' The level written here is the one in progress. In the score board click this runs
+            ' The level written here is the last level won. In the score board click this runs
             ' before NiveauxEnCours is increased, so it records the level just won.
             s1 = "Dernier Niveau ;" + JoueurEnCours + ";" + i.ToString() + ";" + Score.ToString() + "!"
 
@@ -325,6 +325,7 @@ Public Class lejeu
         Try
             fileReader = New StreamReader(Path.Combine(mPath, "niveaux.txt"))
             s1 = fileReader.ReadToEnd()
+            fileReader.Close()
 
             ' h(0), the text before the first "!", is skipped. Each later record fills niveaux(i),
             ' so record i becomes level i and slot 0 stays empty. More than 60 records overflow
@@ -351,7 +352,6 @@ Public Class lejeu
                     niveaux(i).AjouteCase(ca)
                 Next
             Next
-            fileReader.Close()
             ' After the loop i equals h.Length, so Max_Niveau is one more than the last level
             ' number. Any exception jumps past this line and leaves Max_Niveau at 0.
             Max_Niveau = i
@@ -375,8 +375,8 @@ Public Class lejeu
             fileScore = New StreamReader(Path.Combine(mPath, "Scores.txt"))
 
             s1 = fileScore.ReadToEnd()
-            DecodeScore(s1)
             fileScore.Close()
+            DecodeScore(s1)
             Return True
         Catch ex As Exception
             Return False
@@ -510,7 +510,7 @@ Public Class lejeu
             Case VOITURE_BLEUV
                 Bitmap_2CV = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.2cvbleuV.png"))
             Case VOITURE_BLEU
-                Bitmap_2CV = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.2cvbleuV.png"))
+                Bitmap_2CV = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.2cvbleu.png"))
             Case CAMIONV
                 Bitmap_2CV = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.CamionV.png"))
             Case CAMIONH
@@ -758,12 +758,10 @@ Public Class lejeu
 
         Sprite_tableau.selection = True
 
+        ' The winning drag ends here: its release, over the score board, adds no move.
+        tient = False
         ModeJeu = False
         chrono.Enabled = False
-
-        ' reset counter
-        temps = DUREE
-        Sprite_Chronometre.text = Affichage(temps)
 
     End Sub
 
@@ -975,6 +973,10 @@ Public Class lejeu
         ' board click, so 180000 - Temps is its elapsed time.
         imageGraphic.DrawString(Affichage(180000 - ScoreN.Temps), laFont, myBrush, 480 + 180, 360)
         imageGraphic.DrawString(Affichage(DUREE - temps), laFont, myBrush, 480 + 340, 360)
+        imageGraphic.Dispose()
+        myBrush.Dispose()
+        laFont.Dispose()
+        laFontNom.Dispose()
 
         Sprite_tableau = New Sprite_Sid(oBitmap, 0, 0, bgcolor, False)
         FenetreJeu1.SpriteAjoute(Sprite_tableau)
@@ -1256,8 +1258,14 @@ Public Class lejeu
             scoreN.N_Mvt = Total_Mvt
             scoreN.N_niveau = NiveauxEnCours
             scoreN.Temps = temps
-            TableauScore.n_Scores(NiveauxEnCours - 1) = scoreN
+            ' Only a record, as gagner judged it, replaces the stored best.
+            Dim ancien As ScoreNiveau = TableauScore.n_Scores(NiveauxEnCours - 1)
+            If ancien.Mvt > Total_Mvt Or ancien.Temps < temps Then TableauScore.n_Scores(NiveauxEnCours - 1) = scoreN
             EnregistreFichierScore()
+
+            ' reset counter
+            temps = DUREE
+            Sprite_Chronometre.text = Affichage(temps)
 
             Sprite_tableau.Desactive()
             FenetreJeu1.FenetreJeu_Sprites.Remove(Sprite_tableau)
@@ -1352,10 +1360,12 @@ Public Class lejeu
             Sip.Enabled = False
 
             ' Choosing a new name always starts at level 1, and the file is rewritten with the new
-            ' name before play begins.
-            NiveauxEnCours = 1
+            ' name, no level won and no score before play begins.
+            NiveauxEnCours = 0
             ModeReprise = False
             JoueurEnCours = NomDuJoueurSaisie.Text
+            Score = 0
+            sprite_Score.text = AffScore(Score)
             EnregistreFichierScore()
             FenetreJeu1.Controls.Remove(NomDuJoueurSaisie)
             ' on met a jour le sprite du nom 
@@ -1366,7 +1376,7 @@ Public Class lejeu
             FenetreJeu1.FenetreJeu_Sprites.Remove(sprite_ok)
             FenetreJeu1.FenetreJeu_Sprites.Remove(sprite_question)
 
-            PasseAuNiveau(NiveauxEnCours)
+            PasseAuNiveau(1)
             ' le niveau doit etre le 1
 
         ElseIf Not tient And ModeJeu Then

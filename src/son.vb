@@ -13,15 +13,16 @@ Public Class Son
   Private Const SND_MEMORY As Integer = 4
   Private Const SND_LOOP As Integer = 8
   Private Const SND_NOSTOP As Integer = 16
+  Private Shared Epingle As GCHandle
 
   ''' <summary>
   ''' Windows CE functions come from coredll, desktop ones from winmm.
   ''' </summary>
   <System.Runtime.InteropServices.DllImport("coredll.dll", _
       EntryPoint:="PlaySoundW", SetLastError:=True, _
-      CharSet:=CharSet.Ansi, ExactSpelling:=True, _
+      CharSet:=CharSet.Unicode, ExactSpelling:=True, _
       CallingConvention:=CallingConvention.StdCall)> _
-  Private Shared Function PlaySoundCE(ByRef lpszName As _
+  Private Shared Function PlaySoundCE(ByVal lpszName As _
        String, ByVal hModule As Integer, ByVal dwFlags As _
        Integer) As Integer
 
@@ -31,7 +32,7 @@ Public Class Son
       EntryPoint:="PlaySoundA", SetLastError:=True, _
       CharSet:=CharSet.Ansi, ExactSpelling:=True, _
       CallingConvention:=CallingConvention.StdCall)> _
-  Private Shared Function PlaySoundNT(ByRef lpszName As _
+  Private Shared Function PlaySoundNT(ByVal lpszName As _
        String, ByVal hModule As Integer, ByVal dwFlags As _
        Integer) As Integer
 
@@ -77,14 +78,18 @@ Public Class Son
   ''' until playback ends.
   ''' </summary>
   Public Shared Function Play(ByRef btBytes As Byte())
+    ' The array stays pinned until the next call, which stops the sound playing from it.
+    Dim ancien As GCHandle = Epingle
+    Epingle = GCHandle.Alloc(btBytes, GCHandleType.Pinned)
     If Environment.OSVersion.Platform = PlatformID.WinCE Then
 
-      Return PlaySoundBytesCE(btBytes, System.IntPtr.Zero, _
+      Play = PlaySoundBytesCE(btBytes, System.IntPtr.Zero, _
                               SND_ASYNC Or SND_MEMORY)
 
     Else
-      Return PlaySoundBytesNT(btBytes, System.IntPtr.Zero, _
+      Play = PlaySoundBytesNT(btBytes, System.IntPtr.Zero, _
                               SND_ASYNC Or SND_MEMORY)
     End If
+    If ancien.IsAllocated Then ancien.Free()
   End Function
 End Class

@@ -16,10 +16,12 @@ Public Class SpriteText
     Public Sub New()
         transparence = Color.Black
         Transparency.SetColorKey(transparence, transparence)
+        Fonte = New Font(FontFamily.GenericSansSerif, 12, FontStyle.Bold)
 
     End Sub
     Public Sub New(ByVal t As String)
         text = t
+        Fonte = New Font(FontFamily.GenericSansSerif, 12, FontStyle.Bold)
     End Sub
     Public Sub New(ByVal t As String, ByVal xpos As Integer, ByVal ypos As Integer)
         text = t
@@ -59,7 +61,7 @@ Public Class SpriteText
         textold = text
     End Sub
     Public Sub Affichetexte(ByVal g As System.Drawing.Graphics)
-        g.DrawString(text, Fonte, New SolidBrush(Color.Aqua), sx, sy)
+        g.DrawString(text, Fonte, Brushes.Aqua, sx, sy)
     End Sub
     Public Sub Effacetext(ByVal g As System.Drawing.Graphics, ByVal bmBack As Bitmap)
         Dim z As SizeF = g.MeasureString(textold, Fonte)

@@ -36,8 +36,5 @@ Public Class AfficheScoreTests
     Using f As New AfficheScore()
       Assert.Equal({"Ana;12", "Bob;7"}, Lignes(f))
     End Using
-    ' The failed read leaves its reader open until it is collected.
-    GC.Collect()
-    GC.WaitForPendingFinalizers()
   End Sub
 End Class

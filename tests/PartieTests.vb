@@ -18,6 +18,7 @@ Public Class PartieTests
     Assert.Equal("0", Sprite_Mouvement.text)
     Assert.Equal("1", Sprite_AfficheNiveau.text)
     Assert.Equal("00000", sprite_Score.text)
+    Call New SpriteText("1").Affichetexte(FenetreJeu1.CreateGraphics())
     ' The three levels of niveaux.txt.
     Assert.Equal(4, Max_Niveau)
     Assert.Equal(ScreenOrientation.Angle90, SystemSettings.ScreenOrientation)
@@ -32,7 +33,7 @@ Public Class PartieTests
     Assert.True(FenetreJeu1.Controls.Contains(NomDuJoueurSaisie))
     NomDuJoueurSaisie.Text = "Ana"
     Clic(330, 110)
-    Assert.Contains("Dernier Niveau ;Ana;1;0!", File.ReadAllText(Fichier("Scores.txt")))
+    Assert.Contains("Dernier Niveau ;Ana;0;0!", File.ReadAllText(Fichier("Scores.txt")))
     Assert.False(FenetreJeu1.Controls.Contains(NomDuJoueurSaisie))
     Assert.Equal(1, NiveauxEnCours)
     Assert.True(Sprite_feux.IsActive)
@@ -57,7 +58,9 @@ Public Class PartieTests
     NomDuJoueurSaisie.Text = "Cleo"
     Clic(330, 110)
     Assert.Equal(1, NiveauxEnCours)
-    Assert.Contains(";Cleo;1;", File.ReadAllText(Fichier("Scores.txt")))
+    ' Cleo starts with no level won and none of Bob's score.
+    Assert.Contains(";Cleo;0;0!", File.ReadAllText(Fichier("Scores.txt")))
+    Assert.Equal("00000", sprite_Score.text)
   End Sub
 
   <Fact>
@@ -65,9 +68,11 @@ Public Class PartieTests
     Lance()
     NomDuJoueurSaisie.Text = "Ana"
     Clic(330, 110)
-    ' Red car 160 x 80 in column 0, row 2; blue upright car 80 x 160 in column 3, row 1.
+    ' Red car 160 x 80 in column 0, row 2; blue upright car 80 x 160 in column 3, row 1; blue car
+    ' lying in column 0, row 5.
     Assert.Equal(New Rectangle(0, 160, 160, 80), New Rectangle(Pos(Piece(0)), New Size(Piece(0).width, Piece(0).height)))
     Assert.Equal(New Rectangle(240, 80, 80, 160), New Rectangle(Pos(Piece(1)), New Size(Piece(1).width, Piece(1).height)))
+    Assert.Equal(New Rectangle(0, 400, 160, 80), New Rectangle(Pos(Piece(2)), New Size(Piece(2).width, Piece(2).height)))
     Dim debut As Date = Date.Now
     Assert.False(ModeJeu)
     Attend(Function() ModeJeu)
@@ -109,7 +114,8 @@ Public Class PartieTests
     ' 100 for moves within the target, plus the time bonus for about 03:00 left.
     Assert.InRange(Integer.Parse(sprite_Score.text), 270, 280)
     Clic(200, 200)
-    Assert.Contains("Niveau 1;Ana;2;", File.ReadAllText(Fichier("Scores.txt")))
+    ' The moves on the board, where the red car's drag ends.
+    Assert.Contains("Niveau 1;Ana;1;", File.ReadAllText(Fichier("Scores.txt")))
     Assert.Equal(2, NiveauxEnCours)
     Assert.Equal(New Point(320, 0), Pos(Piece(1)))
   End Sub
@@ -166,9 +172,6 @@ Public Class PartieTests
       Lance()
       Assert.Equal(0, Max_Niveau)
     Finally
-      ' The failed load leaves its reader open until it is collected.
-      GC.Collect()
-      GC.WaitForPendingFinalizers()
       File.WriteAllText(Fichier("niveaux.txt"), texte)
     End Try
   End Sub

@@ -38,4 +38,27 @@ Public Class ReglesTests
     Assert.True(CoupeEn(805))
     Assert.False(CoupeEn(665))
   End Sub
+
+  <Fact>
+  Public Sub SeulUnRecordRemplaceLeMeilleurScoreDuFichier()
+    Lance("Fichier Scores!" & vbLf & "Dernier Niveau ;Bob;0;0!" & vbLf &
+      "Niveau 1;Cy;1;180000!Niveau 2;Valdalia;3;0!Niveau 3;Valdalia;4;0!Fin du fichier")
+    Clic(150, 275)
+    Attend(Function() ModeJeu)
+    ' Cy's run took as few moves and no time: Bob's is no better, and Cy's stays.
+    Glisse(280, 120, 280, 280)
+    Glisse(80, 200, 660, 200)
+    Assert.True(CoupeEn(665))
+    Clic(200, 200)
+    Assert.Contains("Niveau 1;Cy;1;180000!", File.ReadAllText(Fichier("Scores.txt")))
+    ' Fewer moves than the stored 3: Bob's run is kept, with the time left when it was won.
+    Attend(Function() ModeJeu)
+    temps = 100000
+    Glisse(400, 360, 240, 360)
+    Glisse(360, 100, 360, 340)
+    Glisse(80, 200, 660, 200)
+    Assert.True(CoupeEn(805))
+    Clic(200, 200)
+    Assert.Contains("Niveau 2;Bob;2;100000!", File.ReadAllText(Fichier("Scores.txt")))
+  End Sub
 End Class
