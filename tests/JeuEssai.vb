@@ -8,7 +8,7 @@ Public MustInherit Class JeuEssai
 
   Public Shared ReadOnly Dossier As String = AppDomain.CurrentDomain.BaseDirectory
 
-  ' Bob saved during level 1, so the game offers level 2.
+  ' Bob has won level 1, so the game offers level 2.
   Protected Const Sauvegarde As String = "Fichier Scores!" & vbLf & "Dernier Niveau ;Bob;1;120!" & vbLf &
     "Niveau 1;Bob;2;180000!Niveau 2;Valdalia;3;0!Niveau 3;Valdalia;4;0!Fin du fichier"
 
