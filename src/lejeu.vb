@@ -548,9 +548,9 @@ Public Class lejeu
         Next
 
         Bitmap_2CV = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.feux.png"))
-        Sprite_feux = New Sprite_Sid(Bitmap_2CV, XFEU, YFEU, Color.Black, TYPE_CAMION + 1)
+        Sprite_feux = New Sprite_Sid(Bitmap_2CV, XFEU, YFEU, Color.Black, 3)
         FenetreJeu1.SpriteAjoute(Sprite_feux)
-        FeuxEtat = TYPE_CAMION + 1
+        FeuxEtat = 3
         Sprite_feux.frame = 1
         Sprite_feux.Active()
         TimerFeux.Enabled = True
@@ -564,9 +564,9 @@ Public Class lejeu
 
         NiveauxEnCours = I
 
-        ' TYPE_CAMION + 2 = 4 is the index of the first level sprite. desactiveSprite, remiseAZero
+        ' 4 is the index of the first level sprite. desactiveSprite, remiseAZero
         ' and the exit test in MouseMove all count from here.
-        lavoiture = TYPE_CAMION + 2
+        lavoiture = 4
 
     End Sub
 
@@ -665,7 +665,7 @@ Public Class lejeu
     Private Function DansTableauX(ByVal x As Integer, ByVal w As Integer) As Boolean
         Dim res As Boolean = True
 
-        If (x < 0 Or (x + w) > 480) Then
+        If (x < X_Debut_Tableau Or (x + w) > X_Fin_Tableau) Then
             res = False
         End If
 
@@ -676,7 +676,7 @@ Public Class lejeu
     Private Function DansTableauY(ByVal y As Integer, ByVal h As Integer) As Boolean
         Dim res As Boolean = True
 
-        If (y < 0 Or (y + h) > 480) Then
+        If (y < Y_Debut_Tableau Or (y + h) > Y_Fin_Tableau) Then
             res = False
         End If
 
@@ -697,11 +697,11 @@ Public Class lejeu
 
         If X < Appro Then
             x1 = X_case
-        ElseIf X > Ynom And X < 90 Then
+        ElseIf X > 70 And X < 90 Then
             x1 = delta
         ElseIf X > 150 And X < 170 Then
-            x1 = Y_level
-        ElseIf X > X_level And X < 250 Then
+            x1 = 160
+        ElseIf X > 230 And X < 250 Then
             x1 = 240
         ElseIf X > 310 And X < 330 Then
             x1 = 320
@@ -970,8 +970,8 @@ Public Class lejeu
         imageGraphic.DrawImage(c2CVImage, New Rectangle(xx, 290, 28, 50), 0, 0, 28, 50, GraphicsUnit.Pixel, ia)
 
         ' Temps in a stored score is the time remaining when that level was won, set in the score
-        ' board click, so 180000 - Temps is its elapsed time.
-        imageGraphic.DrawString(Affichage(180000 - ScoreN.Temps), laFont, myBrush, 480 + 180, 360)
+        ' board click, so DUREE - Temps is its elapsed time.
+        imageGraphic.DrawString(Affichage(DUREE - ScoreN.Temps), laFont, myBrush, 480 + 180, 360)
         imageGraphic.DrawString(Affichage(DUREE - temps), laFont, myBrush, 480 + 340, 360)
         imageGraphic.Dispose()
         myBrush.Dispose()
@@ -1411,9 +1411,9 @@ Public Class lejeu
     Private Sub DemarreFeux()
 
         Bitmap_2CV = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("valdalia.feux.png"))
-        Sprite_feux = New Sprite_Sid(Bitmap_2CV, XFEU, YFEU, Color.Black, TYPE_CAMION + 1)
+        Sprite_feux = New Sprite_Sid(Bitmap_2CV, XFEU, YFEU, Color.Black, 3)
         FenetreJeu1.SpriteAjoute(Sprite_feux)
-        FeuxEtat = TYPE_CAMION + 1
+        FeuxEtat = 3
         Sprite_feux.frame = 1
         Sprite_feux.Active()
         TimerFeux.Enabled = True
