@@ -25,11 +25,11 @@ Public Class AfficheScore
     ' Clearing first means a segment that fails to parse leaves only the levels read before it.
     TableauScore.Reset()
     Dim i As Integer
-    Dim template() As String = s.Split("!"c)
+    Dim Deco() As String = s.Split("!"c)
     Dim ss() As String
     Dim Sn As ScoreNiveau
-    For i = 1 To template.Length - 1
-      ss = template(i).Split(";"c)
+    For i = 1 To Deco.Length - 1
+      ss = Deco(i).Split(";"c)
       Sn = New ScoreNiveau(i, ss(0), Integer.Parse(ss(1)), 180000, ss(2))
       TableauScore.AjouteScore(Sn)
 
@@ -37,15 +37,15 @@ Public Class AfficheScore
 
   End Sub
   Private Sub affiche()
-    Dim en As IEnumerator = TableauScore.score.GetEnumerator
+    Dim en As IEnumerator
     Dim s(2) As String
     Dim Li As ListViewItem
     Dim n As ScoreNiveau
     ' Scores.txt is looked for in the folder of the calling assembly.
-    Dim path As String = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetCallingAssembly.GetName.CodeBase).LocalPath)
+    Dim mPath As String = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetCallingAssembly.GetName.CodeBase).LocalPath)
     Try
       ' A missing or unreadable file is ignored, and the table read last is shown unchanged.
-      Dim sr As New StreamReader(System.IO.Path.Combine(path, "Scores.txt"))
+      Dim sr As New StreamReader(Path.Combine(mPath, "Scores.txt"))
       Dim s1 = sr.ReadToEnd
       sr.Close()
       DecodeScore(s1)

@@ -21,7 +21,7 @@ Partial Public Class FenetreJeu
     Private m_bmBackground As Bitmap                ' Backgound bitmap
     Private m_gFrontBuffer As Graphics              ' Front buffer
     Private m_gDoubleBuffer As Graphics             ' Back buffer
-    Private m_brsBackground As Object = New SolidBrush(Color.Black) ' Background color
+    Private m_brsBackground As Brush = New SolidBrush(Color.Black) ' Background color
     Private m_btTransRed As Byte                    ' transparent color key value
     Private m_btTransGreen As Byte                  ' transparent color key value
     Private m_btTransBlue As Byte                   ' transparent color key value
@@ -132,8 +132,7 @@ Partial Public Class FenetreJeu
         m_bmBackground = New System.Drawing.Bitmap(m_iScrollWidth, m_iScrollHeight)
     End Sub
     Public Sub DrawBackgroundImage(ByVal sFilename As String)
-        Dim bmp As System.Drawing.Bitmap = Nothing
-        bmp = New System.Drawing.Bitmap(sFilename)
+        Dim bmp As New System.Drawing.Bitmap(sFilename)
         DrawBackgroundImage(bmp)
     End Sub
     Public Sub DrawBackgroundImage(ByVal bmp As System.Drawing.Bitmap)

@@ -178,7 +178,7 @@ Public Class lejeu
         Dim Deco() As String
         Dim Deco2() As String
 
-        'd'abord on decp^source au niveau des champs
+        'd'abord on découpe au niveau des champs
         Deco = s.Split("!"c)
 
         ' on nettoie le premier
@@ -276,15 +276,13 @@ Public Class lejeu
             sw = New StreamWriter(Path.Combine(mPath, "Scores.txt"))
             sw.WriteLine("Fichier Scores Valdalia (c) D PELNOLIN 2010!")
 
-            i = NiveauxEnCours
             ' The level written here is the last level won. In the score board click this runs
             ' before NiveauxEnCours is increased, so it records the level just won.
-            s1 = "Dernier Niveau ;" + JoueurEnCours + ";" + i.ToString() + ";" + Score.ToString() + "!"
+            s1 = "Dernier Niveau ;" + JoueurEnCours + ";" + NiveauxEnCours.ToString() + ";" + Score.ToString() + "!"
 
             'Dernier Niveau ;0000;0000
             sw.WriteLine(s1)
 
-            x = New ScoreNiveau()
             ' on ne traite pas le niveau de depart car on sait la-bas que le joueur est bon ne connait pas
             For i = 1 To Max_Niveau - 1
                 ' The score for level i sits in slot i - 1. gagner and the score board click use
@@ -541,8 +539,7 @@ Public Class lejeu
 
         For Each laCase In niveaux(I).n_Cases
             ' pour tous les niveaux supplémentaires
-            Dim newsprite As New Sprite_Sid
-            newsprite = CreerSpriteCase(laCase)
+            Dim newsprite As Sprite_Sid = CreerSpriteCase(laCase)
             FenetreJeu1.SpriteAjoute(newsprite)
 
         Next
@@ -573,9 +570,8 @@ Public Class lejeu
     Private Sub PremierLancement()
         ' on va creer les fichiers de score
         CreerScore()
-        Dim r As Boolean
 
-        r = Charge_Scores()
+        Charge_Scores()
 
     End Sub
 
@@ -728,24 +724,15 @@ Public Class lejeu
 
     Private Sub c_est_Gagne()
         ' affiche la partie ecran de désignation, arette le jeu et compte
-        Dim Soncloche As String
-        Dim mPath As String
-
-        mPath = Path.GetDirectoryName(New Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath)
-        Soncloche = Path.Combine(mPath, "fin.wav")
-
-        Son.Play(Soncloche)
+        Son.Play(SonFin)
 
         ' The level sprites are removed before gagner adds the score board on top.
         desactiveSprite()
 
         ' attention ici le score est lié à deux facteur : le temps mis et le nombre de mvt ...
 
-        Dim i As Integer
-        i = Total_Mvt
-
         ' The move bonus applies when the player used no more moves than the level's target.
-        If i <= niveaux(NiveauxEnCours).mouvements Then
+        If Total_Mvt <= niveaux(NiveauxEnCours).mouvements Then
             Score = Score + 100
         End If
 
@@ -922,14 +909,11 @@ Public Class lejeu
         imageGraphic.DrawString(NiveauxEnCours.ToString(), laFont, myBrush, 480 + 100, 230)
         imageGraphic.DrawString(Total_Mvt.ToString(), laFont, myBrush, 860, 290)
 
-        Dim ScoreN As New ScoreNiveau()
-        ScoreN = TableauScore.n_Scores(NiveauxEnCours - 1)
+        Dim ScoreN As ScoreNiveau = TableauScore.n_Scores(NiveauxEnCours - 1)
 
         Dim laFontNom As New Font("tahoma", 8, FontStyle.Bold Or FontStyle.Italic)
 
         imageGraphic.DrawString(ScoreN.Joueur, laFontNom, myBrush, 660, 244)
-
-        ScoreN.Mvt.ToString()
 
         imageGraphic.DrawString(ScoreN.Mvt.ToString(), laFont, myBrush, 720, 290)
 
@@ -1346,11 +1330,10 @@ Public Class lejeu
             FenetreJeu1.FenetreJeu_Sprites.Remove(sprite_question)
             'passer a nv 1
             NiveauxEnCours = 1
-            ' il faut saisir un nouveau joueur ! 4_4
+            ' il faut saisir un nouveau joueur !
             ModeReprise = False
             SaisirNouveauJoueur()
             Sip.Enabled = True
-            NiveauxEnCours = 1
 
         ElseIf sprite_ok.Equals(sprSprite) Then
             'Un utilisateur vient de saisir son nouveau nom
