@@ -201,7 +201,7 @@ Public Class lejeu
             Deco2 = s1.Split(";"c)
             ' maintenant on a un tableau de ligne
             ' fichier des scores
-            x = New ScoreNiveau(i - 1, Deco2(1), Integer.Parse(Deco2(2)), Long.Parse(Deco2(3)), 0)
+            x = New ScoreNiveau(i - 1, Deco2(1), Integer.Parse(Deco2(2)), Long.Parse(Deco2(3)), Deco2(3))
             TableauScore.AjouteScore(x)
         Next
 
